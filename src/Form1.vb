@@ -54,8 +54,6 @@ Public Class Form1
         sw.LastTested = Now
 
         UpdateDatabase(sw)
-        ' Pool threads finish concurrently, so the shared count must be incremented atomically.
-        Interlocked.Increment(Counter)
 
         ' Grid and log may only be touched on the UI thread; Invoke also holds this worker until
         ' the row is updated.
@@ -65,6 +63,8 @@ Public Class Form1
 
     Private Sub UI_PingComplete(ByVal sw As NetworkSwitch)
 
+        ' Counted here on the UI thread, so the count never runs ahead of the rows reported.
+        Interlocked.Increment(Counter)
         UpdateDGV(sw)
 
         logbox.AppendText(sw.IPAddress & " ping complete - " & sw.Result & vbCrLf)
