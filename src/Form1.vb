@@ -18,6 +18,11 @@ Public Class Form1
 
         Dim SwitchList As List(Of NetworkSwitch)
         SwitchList = GetSwitchListFromDGV()
+        ' An empty grid queues no work, so no worker would turn the buttons back on.
+        If SwitchList.Count = 0 Then
+            Pingbtn.Enabled = True
+            ReloadBtn.Enabled = True
+        End If
 
         ' Caps pool workers at 30, so at most 30 pings block at once; the rest wait in the queue.
         ThreadPool.SetMaxThreads(30, 400)
@@ -163,9 +168,15 @@ Public Class Form1
             .Add("@ID", OleDbType.Integer).Value = sw.ID
         End With
 
-        conn.Open()
-        command.ExecuteNonQuery()
-        conn.Close()
+        Try
+            conn.Open()
+            command.ExecuteNonQuery()
+        Catch ex As Exception
+            ' A failed write is logged on the UI thread; the ping is still counted and reported.
+            Me.Invoke(New Action(Of String)(AddressOf logbox.AppendText), sw.IPAddress & " result not saved - " & ex.Message & vbCrLf)
+        Finally
+            conn.Close()
+        End Try
 
     End Sub
 

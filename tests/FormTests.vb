@@ -120,4 +120,29 @@ Public Class FormTests
         End Using
     End Sub
 
+    ' Ping's error paths: a run with no rows, and a run whose writes fail, must still end.
+    <Fact>
+    Public Sub PingEndsWithEmptyGridOrUnwritableTable()
+        MakeDatabase("127.0.0.1")
+        Using form As New Form1
+            form.Show()
+            form.Pingbtn.PerformClick()
+            Assert.True(form.Pingbtn.Enabled)
+            Assert.True(form.ReloadBtn.Enabled)
+
+            form.ReloadBtn.PerformClick()
+            File.Delete("C:\test\pingDB.mdb")
+            Dim started As DateTime = Now
+            form.Pingbtn.PerformClick()
+            While Not form.Pingbtn.Enabled AndAlso Now < started.AddMinutes(1)
+                Application.DoEvents()
+            End While
+
+            Assert.True(form.ReloadBtn.Enabled)
+            Dim log As String() = form.logbox.Lines.Where(Function(line) line <> "").ToArray()
+            Assert.StartsWith("127.0.0.1 result not saved - ", log.First())
+            Assert.Equal({"127.0.0.1 ping complete - True", "Finished all tests"}, log.Skip(log.Length - 2))
+        End Using
+    End Sub
+
 End Class
