@@ -55,6 +55,7 @@ Public Class Form1
             ' Any send failure counts as a failed ping, so the item is still counted and reported.
             sw.Result = False
         End Try
+        p.Dispose()
 
         sw.LastTested = Now
 
@@ -132,26 +133,30 @@ Public Class Form1
         Dim SwitchList As New List(Of NetworkSwitch)
 
         conn.Open()
-        reader = command.ExecuteReader()
+        Try
+            reader = command.ExecuteReader()
 
-        While reader.Read
+            While reader.Read
 
 
-            Dim sw As New NetworkSwitch
-            With sw
-                .ID = reader("ID")
-                .IPAddress = reader("IP")
-                If IsDBNull(reader("LastTested")) Then
-                    ' DateTime is a value type, so an empty date becomes DateTime.MinValue.
-                    .LastTested = Nothing
-                Else
-                    .LastTested = reader("LastTested")
-                End If
-                .Result = reader("Result")
-            End With
-            SwitchList.Add(sw)
-        End While
-        conn.Close()
+                Dim sw As New NetworkSwitch
+                With sw
+                    .ID = reader("ID")
+                    .IPAddress = reader("IP")
+                    If IsDBNull(reader("LastTested")) Then
+                        ' DateTime is a value type, so an empty date becomes DateTime.MinValue.
+                        .LastTested = Nothing
+                    Else
+                        .LastTested = reader("LastTested")
+                    End If
+                    .Result = reader("Result")
+                End With
+                SwitchList.Add(sw)
+            End While
+            reader.Close()
+        Finally
+            conn.Close()
+        End Try
 
         Return SwitchList
 

@@ -86,6 +86,10 @@ Namespace Global.System.Data.OleDb
             Return Reader.Read()
         End Function
 
+        Public Sub Close()
+            Reader.Close()
+        End Sub
+
         Default Public ReadOnly Property Item(ByVal name As String) As Object
             Get
                 Return Reader(name)
